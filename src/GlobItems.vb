@@ -227,3 +227,160 @@ Public Class ProOraType
         Return Nothing
     End Function
 End Class
+
+''' <summary>
+''' State and helpers shared by every form: the preferences, the recent files, the activity log,
+''' text formatting for the panes and the reading of bind variables and their values.
+''' </summary>
+Friend Module GlobItems
+
+    Public FileSaved As Boolean = True
+    Public nextLabel As Integer = 1
+    Public recFile(0 To 3) As String
+
+    Public Pref_qTimeout As Integer = 1800
+    Public Pref_ShowPass As Boolean
+    Public Pref_SavePass As Integer = 3
+    Public Pref_ILPCost, Pref_ILPConn, Pref_ILPDate, Pref_ILPTime As Boolean
+    Public Pref_ILEElaps, Pref_ILESLR, Pref_ILERows, Pref_ILEConn, Pref_ILEDate, Pref_ILETime As Boolean
+
+    Private logControl As TextBox
+
+    Public Sub SetLogControl(ByVal tb As TextBox)
+        logControl = tb
+    End Sub
+
+    ''' <summary>
+    ''' Adds a line to the activity log. Worker threads hand the line over to the box's own thread.
+    ''' </summary>
+    Public Sub WriteLog(ByVal text As String)
+        If logControl Is Nothing Then Return
+        If logControl.InvokeRequired Then
+            logControl.BeginInvoke(New Action(Of String)(AddressOf WriteLog), text)
+        Else
+            logControl.AppendText(text & ControlChars.CrLf)
+        End If
+    End Sub
+
+    Public Sub WriteLogDebug(ByVal text As String)
+        Debug.WriteLine(text)
+    End Sub
+
+    Public Sub expMessage()
+        MessageBox.Show("The trial period of Select Fast! has expired." & Chr(13) & _
+                        "To go on using it, you need to purchase a license. See details in About/License box.", _
+                        "Trial Expired", MessageBoxButtons.OK)
+    End Sub
+
+    Public Function ValidateCInt(ByVal text As String) As Boolean
+        Try
+            Dim v As Integer = CInt(text)
+            Return True
+        Catch ex As Exception
+            MessageBox.Show("""" & text & """ is not a valid integer number.", "Validation Error")
+            Return False
+        End Try
+    End Function
+
+    Public Function GText(ByVal text As String) As String
+        If text = "(null)" Then Return ""
+        Return text
+    End Function
+
+    ''' <summary>
+    ''' For example, 850 gives "850 µs", 12500 gives "12.5 ms" and 3723000000 gives "1:02:03 h".
+    ''' </summary>
+    Public Function GTextMicros(ByVal micros As Long) As String
+        If micros < 1000 Then Return CStr(micros) & " µs"
+        If micros < 1000000 Then Return Format(micros / 1000, "0.###") & " ms"
+        If micros < 60000000 Then Return Format(micros / 1000000, "0.###") & " s"
+        Dim ts As TimeSpan = TimeSpan.FromTicks(micros * 10)
+        If ts.TotalHours < 1 Then Return Format(ts.Minutes, "0") & ":" & Format(ts.Seconds, "00") & " min"
+        Return Format(Math.Floor(ts.TotalHours), "0") & ":" & Format(ts.Minutes, "00") & ":" & Format(ts.Seconds, "00") & " h"
+    End Function
+
+    ''' <summary>
+    ''' For example, 900 gives "900 bytes" and 1536 gives "1.5 KB".
+    ''' </summary>
+    Public Function GTextBytes(ByVal bytes As Long) As String
+        If bytes < 1024 Then Return CStr(bytes) & " bytes"
+        If bytes < 1048576 Then Return Format(bytes / 1024, "0.#") & " KB"
+        If bytes < 1073741824 Then Return Format(bytes / 1048576, "0.#") & " MB"
+        Return Format(bytes / 1073741824, "0.#") & " GB"
+    End Function
+
+    ''' <summary>
+    ''' Adds one BindVar for each bind variable of the text, in order of appearance: each "?" and
+    ''' each distinct ":name", skipping quoted text and comments. Orders start at 1, and the position
+    ''' is the index of the "?" or the ":" in the text.
+    ''' </summary>
+    Public Sub parseBindVariables(ByVal queryText As String, ByVal prm As ParamSet)
+        Dim names As New Hashtable
+        Dim order As Integer = 0
+        Dim n As Integer = queryText.Length
+        Dim i As Integer = 0
+        While i < n
+            Dim c As Char = queryText.Chars(i)
+            Dim pair As String = queryText.Substring(i, Math.Min(2, n - i))
+            Dim closeAt As Integer = -2
+            If c = "'"c Or c = """"c Then
+                closeAt = queryText.IndexOf(c, i + 1)
+            ElseIf pair = "--" Then
+                closeAt = queryText.IndexOf(ControlChars.Lf, i)
+            ElseIf pair = "/*" Then
+                closeAt = queryText.IndexOf("*/", i + 2)
+                If closeAt >= 0 Then closeAt += 1
+            ElseIf c = "?"c Then
+                order += 1
+                prm.AddVarData(New BindVar("?", order, i))
+            ElseIf c = ":"c Then
+                Dim j As Integer = i + 1
+                While j < n AndAlso (Char.IsLetterOrDigit(queryText.Chars(j)) Or "_$#".IndexOf(queryText.Chars(j)) >= 0)
+                    j += 1
+                End While
+                Dim bvName As String = queryText.Substring(i, j - i)
+                If j > i + 1 And Not names.ContainsKey(bvName.ToUpper) Then
+                    names.Add(bvName.ToUpper, bvName)
+                    order += 1
+                    prm.AddVarData(New BindVar(bvName, order, i))
+                End If
+                closeAt = j - 1
+            End If
+            ' An unclosed quote or comment runs to the end of the text.
+            If closeAt = -1 Then closeAt = n
+            If closeAt >= 0 Then i = closeAt
+            i += 1
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Reads YYYY-MM-DD-HH24:MI:SS or YYYY-MM-DD. With emptyOk, an empty text is accepted (it binds
+    ''' as NULL) and value is left as it is.
+    ''' </summary>
+    Public Function OraParseDate(ByVal text As String, ByRef value As OracleDateTime, ByVal emptyOk As Boolean) As Boolean
+        Return OraParseDateFormats(text, value, emptyOk, New String() {"yyyy-MM-dd-HH:mm:ss", "yyyy-MM-dd"})
+    End Function
+
+    ''' <summary>
+    ''' As OraParseDate, and also YYYY-MM-DD-HH24:MI:SS.FF3.
+    ''' </summary>
+    Public Function OraParseTimestamp(ByVal text As String, ByRef value As OracleDateTime, ByVal emptyOk As Boolean) As Boolean
+        Return OraParseDateFormats(text, value, emptyOk, New String() {"yyyy-MM-dd-HH:mm:ss.fff", "yyyy-MM-dd-HH:mm:ss", "yyyy-MM-dd"})
+    End Function
+
+    Private Function OraParseDateFormats(ByVal text As String, ByRef value As OracleDateTime, ByVal emptyOk As Boolean, ByVal formats() As String) As Boolean
+        If text = "" Then Return emptyOk
+        Dim d As DateTime
+        If Not DateTime.TryParseExact(text.Trim, formats, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then Return False
+        value = New OracleDateTime(d)
+        Return True
+    End Function
+
+    Public Function OraParseNumber(ByVal text As String, ByRef value As OracleNumber, ByVal emptyOk As Boolean) As Boolean
+        If text = "" Then Return emptyOk
+        Dim d As Decimal
+        If Not Decimal.TryParse(text.Trim, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d) Then Return False
+        value = New OracleNumber(d)
+        Return True
+    End Function
+End Module

@@ -318,7 +318,7 @@ Module LoadSave
         Next
     End Sub
     Private Function GetAttrValue(ByVal nd As XmlNode, ByVal aName As String, ByVal defaultValue As String) As String
-        Dim na As XmlAttribute = nd.Attributes.Item(aName)
+        Dim na As XmlAttribute = nd.Attributes(aName)
         If na Is Nothing Then
             Return defaultValue
         Else

@@ -596,6 +596,54 @@ Public Class MainForm
         ExecQuery()
     End Sub
 
+    ''' <summary>
+    ''' The steps of GenPlan, except that a text with bind variables and no parametrization opens the
+    ''' dialog. The execution runs on its task's thread and ends in NotifyEndExecQuery.
+    ''' </summary>
+    Private Sub ExecQuery()
+        ' query requirements
+        If Not StoreVersion() Then
+            Return
+        End If
+        If currentQuery Is Nothing Then
+            MessageBox.Show("No query selected.", "Error")
+            Return
+        End If
+
+        ' Param set requirements
+        If currentParam Is Nothing Then
+            VerifyParam(True)
+        End If
+        If currentParam Is Nothing Then
+            Return
+        End If
+
+        tvBrowser.SelectedNode = currentParam
+
+        ' Connection requirements:
+        Dim theCi As ConnInfo = GetActiveConnected()
+        If theCi Is Nothing Then
+            Return
+        End If
+
+        ' execution
+        Cursor = Cursors.WaitCursor
+        Dim theEi As ExecInfo = theCi.executeReadAll(currentQuery, currentParam)
+        If theEi Is Nothing Then
+            GlobItems.WriteLog("Execution could not be started for this statement.")
+        Else
+            theEi.ImageIndex = 4
+            theEi.SelectedImageIndex = 5
+            currentParam.Nodes.Add(theEi)
+            currentParam.ciLastExecution = theEi
+            tvBrowser.SelectedNode = theEi
+            GlobItems.FileSaved = False
+            theEi.theExecTsk.Start()
+            GlobItems.WriteLog("Executing " & currentQuery.ciLabel & "/" & currentParam.ciLabel & "...")
+        End If
+        Cursor = Cursors.Arrow
+    End Sub
+
     Public Sub NotifyEndExecQuery(ByVal ei As ExecInfo, ByVal msgErro As String, ByVal rStatus As Integer, ByVal newLabel As String)
         ' do proper name assignment, generates error if one is not provided
         ei.ciLabel = newLabel
