@@ -73,3 +73,155 @@ Public Class ConnectionTests
         Assert.False(ci.checkAView("V$SESSION"))
     End Sub
 End Class
+
+''' <summary>
+''' Plans, executions and tuning tasks on ORCL, through ConnInfo and ExecTask as the program joins
+''' them; an execution reports to a main window that is never shown.
+''' </summary>
+Public Class QueryJobTests
+    Implements IClassFixture(Of OrclFixture)
+
+    Private ReadOnly db As OrclFixture
+    Private ReadOnly ci As ConnInfo
+
+    Public Sub New(ByVal fixture As OrclFixture)
+        db = fixture
+        ConnInfo.Clear()
+        db.Log.Clear()
+        ci = db.Account("SCOTT", "ORCL")
+        ci.setActive()
+        Assert.True(ci.openConnection())
+        If MainForm.theMainForm Is Nothing Then
+            MainForm.theMainForm = New MainForm()
+            Assert.NotEqual(IntPtr.Zero, MainForm.theMainForm.Handle)
+        End If
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        While Not done() And clock.Elapsed.TotalSeconds < 60
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    Private Shared Function NewParamSet(ByVal text As String, ByVal timeout As Integer, ByVal maxRec As Integer) As ParamSet
+        Dim qi As New QueryInfo With {.ciLabel = "Query #1", .ciQueryText = text}
+        Dim ps As New ParamSet With {.ciLabel = "Parametrization #1", .ciTimeout = timeout, .ciMaxRecCount = maxRec}
+        GlobItems.parseBindVariables(text, ps)
+        ps.AddBasicIParData()
+        qi.Nodes.Add(ps)
+        Return ps
+    End Function
+
+    Private Function Execute(ByVal text As String, Optional ByVal timeout As Integer = 60, Optional ByVal maxRec As Integer = -1) As ExecInfo
+        Dim ps As ParamSet = NewParamSet(text, timeout, maxRec)
+        Dim ei As ExecInfo = ci.executeReadAll(ps.getQuery, ps)
+        ps.Nodes.Add(ei)
+        Assert.Equal(1, ei.RunningStatus)
+        ei.theExecTsk.Start()
+        WaitFor(Function() ei.RunningStatus <> 1)
+        Return ei
+    End Function
+
+    Private Shared Function Stat(ByVal ei As ExecInfo, ByVal name As String) As Long
+        For Each sd As StatData In ei.GetStatData
+            If sd.sdName = name Then Return sd.sdValue
+        Next
+        Return 0
+    End Function
+
+    Private Shared Sub CollectSteps(ByVal pn As PlanNode, ByVal steps As List(Of PlanNode))
+        steps.Add(pn)
+        For Each child As PlanNode In pn.Nodes
+            CollectSteps(child, steps)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub GeneratedPlanOfAJoinNamesTheJoinedTables()
+        Dim ps As ParamSet = NewParamSet("select e.ename, d.dname from emp e, dept d where e.deptno = d.deptno and e.sal > :sal", 60, -1)
+        Dim epi As ExecPlanInfo = ci.generatePlan(ps.getQuery, ps)
+        Assert.Equal("SELECT STATEMENT", epi.ciTopStep.Text)
+        Dim steps As New List(Of PlanNode)
+        CollectSteps(epi.ciTopStep, steps)
+        Dim emp As PlanNode = steps.Find(Function(s) s.ObjectName = "EMP")
+        Assert.Equal("TABLE ACCESS FULL on SCOTT.EMP", emp.Text)
+        Assert.Equal(14, emp.ObjectNumRows)
+        Assert.Contains(steps, Function(s) s.ObjectName = "DEPT" And s.AccessPredicates <> "(null)")
+        Assert.Equal(epi.ciSteps.Count, steps.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ExecutionCollectsRowsStatisticsAndItsCursorIsCaptured()
+        Dim text As String = "select * from orders where customer = :c"
+        Dim ps As ParamSet = NewParamSet(text, 60, -1)
+        CType(ps.GetVarData(0), BindVar).biValue = "CUSTOMER 5"
+        Dim ei As ExecInfo = ci.executeReadAll(ps.getQuery, ps)
+        ps.Nodes.Add(ei)
+        ei.theExecTsk.Start()
+        WaitFor(Function() ei.RunningStatus <> 1)
+        Assert.Equal(2, ei.RunningStatus)
+        Assert.Equal("Execution", ei.ciLabel)
+        Assert.Equal(25, Stat(ei, ExecInfo.ROWS_FETCHED))
+        Assert.True(Stat(ei, ExecInfo.CLIENT_TIME) > 0)
+        Dim indexReads As Long = Stat(ei, "session logical reads")
+        Assert.True(indexReads > 0)
+        Assert.True(Stat(ei, "bytes sent via SQL*Net to client") > 0)
+
+        Dim epi As ExecPlanInfo = ci.capturePlan(ps.getQuery, ps)
+        Assert.DoesNotContain("Cursor not found", db.Log.Text)
+        Assert.Equal(2, epi.ciType)
+        Assert.Equal("INDEX RANGE SCAN on SCOTT.ORDERS_CUSTOMER_IX", CType(epi.ciTopStep.Nodes(0).Nodes(0), PlanNode).Text)
+
+        Dim scan As ExecInfo = Execute("select * from orders where amount = 99.5")
+        Assert.True(Stat(scan, "session logical reads") > 10 * indexReads)
+        Assert.Equal(1, Stat(scan, "table scans"))
+    End Sub
+
+    <Fact>
+    Public Sub RecordLimitEndsAnExecutionAsPartial()
+        Dim ei As ExecInfo = Execute("select * from emp", maxRec:=5)
+        Assert.Equal(4, ei.RunningStatus)
+        Assert.Equal(5, Stat(ei, ExecInfo.ROWS_FETCHED))
+        Assert.Contains("Execution interrupted for Query #1/Parametrization #1.", db.Log.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TimeoutInterruptsALongExecution()
+        Dim clock As Stopwatch = Stopwatch.StartNew()
+        Dim ei As ExecInfo = Execute("select count(*) from orders a, orders b", timeout:=1)
+        Assert.Equal(4, ei.RunningStatus)
+        Assert.True(clock.Elapsed.TotalSeconds < 30)
+    End Sub
+
+    <Fact>
+    Public Sub FailingStatementEndsWithItsError()
+        Dim ei As ExecInfo = Execute("select * from no_such_table")
+        Assert.Equal(3, ei.RunningStatus)
+        Assert.Contains("ORA-00942", db.Log.Text)
+        Assert.Equal(0, ei.GetStatData.Count)
+    End Sub
+
+    <Fact>
+    Public Sub TuningTaskReportsTheFullScanAndIsDropped()
+        Dim adv As ConnInfo = Nothing
+        Dim taskName As String = Nothing
+        Assert.True(ci.createTuningTask("select * from orders where amount > 9000", adv, taskName))
+        Assert.Same(ci, adv)
+        Assert.True(adv.startTuningTask(taskName))
+        Dim status As String = Nothing, started As String = Nothing, elapsed As String = Nothing
+        Dim taskId As Integer
+        WaitFor(Function() adv.verifyTuningTask(taskName, status, taskId, started, elapsed) And status = "COMPLETED")
+        Assert.Equal("COMPLETED", status)
+        Assert.True(taskId > 0)
+        Assert.Matches("^\d\d:\d\d:\d\d$", elapsed)
+        Dim report As String = adv.getTuningTaskReport(taskName)
+        Assert.Contains("50000 rows (analysed) of table SCOTT.ORDERS by a full table scan", report)
+
+        adv.dropTuningTask(taskName)
+        status = "GONE"
+        Assert.True(adv.verifyTuningTask(taskName, status, taskId, started, elapsed))
+        Assert.Equal("GONE", status)
+    End Sub
+End Class
