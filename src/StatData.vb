@@ -11,7 +11,7 @@ Public Class StatData
             If sdTextValue Is Nothing Then
             ' These are scaled by 10000 into microseconds, e.g. 5 becomes 50000, and the same
             ' applies to number 29031973.
-            If sdName = "recursive cpu usage" Or sdName = "cpu used by this session" Or sdNumber = 29031973 Then
+            If sdName = "recursive cpu usage" Or sdName.ToLower = "cpu used by this session" Or sdNumber = 29031973 Then
                 Return GTextMicros(sdValue * 10000)
             ElseIf sdName = "client time" Then
                 Return GTextMicros(sdValue)

@@ -113,6 +113,31 @@ Public Class AnalysisTests
     End Sub
 
     <Fact>
+    Public Sub PreferencesAreKeptInTheRegistry()
+        RegFnc.createKeys()
+        RegFnc.loadPrefs()
+        Dim timeout As Integer = GlobItems.Pref_qTimeout, savePass As Integer = GlobItems.Pref_SavePass, rows As Boolean = GlobItems.Pref_ILERows
+        Try
+            GlobItems.Pref_qTimeout = 77
+            GlobItems.Pref_SavePass = 2
+            GlobItems.Pref_ILERows = Not rows
+            RegFnc.savePrefs()
+            GlobItems.Pref_qTimeout = 1
+            GlobItems.Pref_SavePass = 1
+            GlobItems.Pref_ILERows = rows
+            RegFnc.loadPrefs()
+            Assert.Equal(77, GlobItems.Pref_qTimeout)
+            Assert.Equal(2, GlobItems.Pref_SavePass)
+            Assert.Equal(Not rows, GlobItems.Pref_ILERows)
+        Finally
+            GlobItems.Pref_qTimeout = timeout
+            GlobItems.Pref_SavePass = savePass
+            GlobItems.Pref_ILERows = rows
+            RegFnc.savePrefs()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TrialRunsUntilItsEndAndRefusesAMadeUpKey()
         Assert.Equal(1, License.checkH(New Date(2000, 1, 1)))
         Assert.Equal(0, License.checkH(Today.AddYears(1)))

@@ -72,6 +72,32 @@ Public Class ConnectionTests
         Assert.False(ci.IsConnected)
         Assert.False(ci.checkAView("V$SESSION"))
     End Sub
+
+    ''' <summary>
+    ''' SfaConn.open tells the user why a connection failed; the test's own timer closes that
+    ''' message box and keeps its caption.
+    ''' </summary>
+    <Fact>
+    Public Sub AccountOnAnUnknownDatabaseFailsToConnect()
+        Dim captions As New List(Of String)
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms
+                                        If f.Modal Then
+                                            captions.Add(f.Text)
+                                            f.Close()
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        closer.Start()
+        Dim ci As ConnInfo = db.Account("SCOTT", "NOSUCHDB")
+        Assert.False(ci.openConnection())
+        closer.Stop()
+        Assert.Equal({"Connection Error"}, captions.ToArray)
+        Assert.False(ci.IsConnected)
+        Assert.DoesNotContain("Successfully connected", db.Log.Text)
+    End Sub
 End Class
 
 ''' <summary>
