@@ -6,6 +6,8 @@ Imports System.Windows.Forms
 ''' PLAN_TABLE already there (creating it asks the user), and an activity log to read.
 ''' </summary>
 Public Class OrclFixture
+    Implements IDisposable
+
     Public ReadOnly Log As New TextBox
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "sfa-tests-" & Guid.NewGuid.ToString("N"))
 
@@ -23,6 +25,12 @@ Public Class OrclFixture
                 "cpu_cost numeric, io_cost numeric, temp_space numeric, access_predicates varchar2(4000), filter_predicates varchar2(4000))"
             cmd.ExecuteNonQuery()
         End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ConnInfo.closeAllConnections()
+        ConnInfo.Clear()
+        Directory.Delete(Folder, True)
     End Sub
 
     Public Function Account(ByVal user As String, ByVal database As String) As ConnInfo
@@ -219,6 +227,7 @@ Public Class QueryJobTests
         Dim ei As ExecInfo = Execute("select count(*) from orders a, orders b", timeout:=1)
         Assert.Equal(4, ei.RunningStatus)
         Assert.True(clock.Elapsed.TotalSeconds < 30)
+        Assert.True(Stat(ei, "CPU used by this session") > 0)
     End Sub
 
     <Fact>

@@ -176,7 +176,7 @@ Namespace System.Data.OracleClient
             Dim r As OracleDataReader = ExecuteReader(CommandBehavior.Default)
             Try
                 If Not r.Read() OrElse r.IsDBNull(0) Then Return Nothing
-                If r.GetName(0).Equals("sysdate()", StringComparison.OrdinalIgnoreCase) Then
+                If Regex.IsMatch(CommandText, "^\s*SELECT\s+SYSDATE\s+FROM\s+DUAL\s*$", RegexOptions.IgnoreCase) Then
                     Return New OracleDateTime(OracleSession.FromJulian(Convert.ToDouble(r.GetValue(0))))
                 End If
                 Return New OracleString(r.GetString(0))
@@ -246,10 +246,6 @@ Namespace System.Data.OracleClient
 
         Public Function IsDBNull(ByVal i As Integer) As Boolean
             Return reader.IsDBNull(i)
-        End Function
-
-        Friend Function GetName(ByVal i As Integer) As String
-            Return reader.GetName(i)
         End Function
 
         Friend Function GetValue(ByVal i As Integer) As Object

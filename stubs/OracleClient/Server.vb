@@ -83,9 +83,13 @@ Namespace System.Data.OracleClient
                 End If
                 If Not File.Exists(dbFile) Then MakeDatabase(dbFile, seed)
                 lastSid += 1
-                Dim s As New OracleSession(lastSid, 400000 + lastSid, user.ToUpper, dbFile)
-                Sessions.Add(s)
-                Return s
+                Try
+                    Dim s As New OracleSession(lastSid, 400000 + lastSid, user.ToUpper, dbFile)
+                    Sessions.Add(s)
+                    Return s
+                Catch ex As Exception
+                    Throw ToOracle(ex)
+                End Try
             End SyncLock
         End Function
 
@@ -205,14 +209,6 @@ Namespace System.Data.OracleClient
             UserName = nUser
             Db = New SqliteConnection("Data Source=" & dbFile & ";Pooling=False")
             Db.Open()
-            Db.CreateFunction(Of Object)("sysdate", Function() ToJulian(DateTime.Now))
-            Db.CreateFunction(Of Object, Object)("trunc", Function(d) If(TypeOf d Is DBNull, d, Math.Floor(Convert.ToDouble(d) - 0.5) + 0.5))
-            Db.CreateFunction(Of Object, Object)("rawtohex", Function(x) x)
-            Db.CreateFunction(Of Object, Object)("hextoraw", Function(x) x)
-            Db.CreateFunction(Of Object, Object)("to_number", AddressOf ToNumber)
-            Db.CreateFunction(Of Object)("to_char", AddressOf ToChar)
-            Db.CreateFunction(Of Object)("decode", AddressOf Decode)
-            Db.CreateFunction(Of String, String, Object)("sys_context", AddressOf SysContext)
 
             Dim analyzed As String = "NULL"
             Dim made As Long = Convert.ToInt64(NewCommand("PRAGMA user_version").ExecuteScalar())
@@ -247,7 +243,7 @@ Namespace System.Data.OracleClient
             Db.Dispose()
         End Sub
 
-#Region "dates and functions"
+#Region "dates and SQL"
         ''' <summary>
         ''' Dates are Julian day numbers, so that Oracle's date arithmetic works on them as it is.
         ''' </summary>
@@ -259,51 +255,84 @@ Namespace System.Data.OracleClient
             Return DateTime.FromOADate(j - 2415018.5)
         End Function
 
-        Private Shared Function ToNumber(ByVal x As Object) As Object
-            If TypeOf x Is String Then
-                Dim d As Double = Double.Parse(CStr(x), Globalization.CultureInfo.InvariantCulture)
-                If d = Math.Floor(d) And Math.Abs(d) < 9.0E+18 Then Return CLng(d)
-                Return d
-            End If
-            Return x
+        Private Shared Function ToNumber(ByVal x As String) As Object
+            Dim d As Double = Double.Parse(x, Globalization.CultureInfo.InvariantCulture)
+            If d = Math.Floor(d) And Math.Abs(d) < 9.0E+18 Then Return CLng(d)
+            Return d
         End Function
 
         ''' <summary>
-        ''' TO_CHAR(number) and TO_CHAR(date, format) with the format elements YYYY, MM, DD, HH24, MI
-        ''' and SS.
+        ''' Rewrites each call NAME(arguments) of the code by what f makes of its arguments, split at
+        ''' the commas of the call's own level; calls in the arguments are rewritten first.
         ''' </summary>
-        Private Shared Function ToChar(ByVal args As Object()) As Object
-            If TypeOf args(0) Is DBNull Then Return DBNull.Value
-            If args.Length = 1 Then Return Convert.ToString(args(0), Globalization.CultureInfo.InvariantCulture)
-            Dim fmt As String = Regex.Replace(CStr(args(1)), "YYYY|HH24|MI|SS|MM|DD|[A-Za-z]", _
-                Function(m) If(m.Value = "YYYY", "yyyy", If(m.Value = "HH24", "HH", If(m.Value = "MI", "mm", If(m.Value = "SS", "ss", _
-                            If(m.Value = "MM", "MM", If(m.Value = "DD", "dd", "\" & m.Value)))))), RegexOptions.IgnoreCase)
-            Return FromJulian(Convert.ToDouble(args(0))).ToString(fmt, Globalization.CultureInfo.InvariantCulture)
-        End Function
-
-        ''' <summary>
-        ''' DECODE(expr, search1, result1, ..., default): NULL matches NULL.
-        ''' </summary>
-        Private Shared Function Decode(ByVal args As Object()) As Object
-            Dim i As Integer = 1
-            While i + 1 < args.Length
-                If SameValue(args(0), args(i)) Then Return args(i + 1)
-                i += 2
+        Private Shared Function RewriteCalls(ByVal code As String, ByVal name As String, ByVal f As Func(Of List(Of String), String)) As String
+            Dim callRx As New Regex("(?<![\w$#.""])" & name & "\s*\(", RegexOptions.IgnoreCase)
+            Dim m As Match = callRx.Match(code)
+            While m.Success
+                Dim args As New List(Of String)
+                Dim depth As Integer = 0
+                Dim argStart As Integer = m.Index + m.Length
+                Dim i As Integer = argStart
+                While i < code.Length AndAlso Not (code(i) = ")"c And depth = 0)
+                    If code(i) = "'"c Then
+                        i = code.IndexOf("'"c, i + 1)
+                        If i < 0 Then Return code
+                    ElseIf code(i) = "("c Then
+                        depth += 1
+                    ElseIf code(i) = ")"c Then
+                        depth -= 1
+                    ElseIf code(i) = ","c And depth = 0 Then
+                        args.Add(RewriteCalls(code.Substring(argStart, i - argStart), name, f))
+                        argStart = i + 1
+                    End If
+                    i += 1
+                End While
+                If i >= code.Length Then Return code
+                args.Add(RewriteCalls(code.Substring(argStart, i - argStart), name, f))
+                Dim replacement As String = f(args)
+                If replacement Is Nothing Then replacement = code.Substring(m.Index, i + 1 - m.Index)
+                code = code.Substring(0, m.Index) & replacement & code.Substring(i + 1)
+                m = callRx.Match(code, m.Index + replacement.Length)
             End While
-            If i < args.Length Then Return args(i)
-            Return DBNull.Value
+            Return code
         End Function
 
-        Private Shared Function SameValue(ByVal a As Object, ByVal b As Object) As Boolean
-            If TypeOf a Is DBNull Or TypeOf b Is DBNull Then Return TypeOf a Is DBNull And TypeOf b Is DBNull
-            If TypeOf a Is String Or TypeOf b Is String Then Return Convert.ToString(a, Globalization.CultureInfo.InvariantCulture) = Convert.ToString(b, Globalization.CultureInfo.InvariantCulture)
-            Return Convert.ToDouble(a) = Convert.ToDouble(b)
-        End Function
-
-        Private Function SysContext(ByVal ns As String, ByVal key As String) As Object
-            If key.ToUpper = "SESSIONID" Then Return AudSid
-            If key.ToUpper = "SESSION_USER" Or key.ToUpper = "CURRENT_USER" Then Return UserName
-            Return DBNull.Value
+        ''' <summary>
+        ''' Oracle's SQL as SQLite takes it, with SQLite's own functions: SYSDATE, TRUNC of a date and
+        ''' TO_CHAR of a date work on Julian day numbers; DECODE is a CASE (NULL matching NULL);
+        ''' TO_NUMBER, RAWTOHEX, HEXTORAW and SYS_CONTEXT('USERENV', ...) as their values; names
+        ''' holding # are quoted.
+        ''' </summary>
+        Public Function Rewrite(ByVal sql As String) As String
+            Dim code As String = MapCode(sql, Function(c) Regex.Replace(Regex.Replace(c, "(?<![\w$#])SYSDATE(?![\w$#(])", "julianday('now','localtime')", RegexOptions.IgnoreCase), _
+                                                                      "(?<![\w$#])([A-Za-z_][\w$]*#[\w$#]*)", """$1"""))
+            code = RewriteCalls(code, "decode", Function(a)
+                                                    Dim c As String = "CASE"
+                                                    For i As Integer = 1 To a.Count - 2 Step 2
+                                                        c &= " WHEN (" & a(0) & ") IS (" & a(i) & ") THEN (" & a(i + 1) & ")"
+                                                    Next
+                                                    If a.Count Mod 2 = 0 Then c &= " ELSE (" & a(a.Count - 1) & ")"
+                                                    Return c & " END"
+                                                End Function)
+            code = RewriteCalls(code, "to_char", Function(a)
+                                                     If a.Count = 1 Then Return "CAST((" & a(0) & ") AS TEXT)"
+                                                     Dim fmt As Match = Regex.Match(a(1), "^\s*'([^']*)'\s*$")
+                                                     If a.Count > 2 Or Not fmt.Success Then Return Nothing
+                                                     Return "strftime('" & Regex.Replace(fmt.Groups(1).Value.Replace("%", "%%"), "YYYY|HH24|MI|SS|MM|DD", _
+                                                         Function(t) New Dictionary(Of String, String) From {{"YYYY", "%Y"}, {"HH24", "%H"}, {"MI", "%M"}, _
+                                                             {"SS", "%S"}, {"MM", "%m"}, {"DD", "%d"}}(t.Value.ToUpper), RegexOptions.IgnoreCase) & "', (" & a(0) & "))"
+                                                 End Function)
+            code = RewriteCalls(code, "trunc", Function(a) If(a.Count = 1, "julianday(date((" & a(0) & ")))", Nothing))
+            code = RewriteCalls(code, "to_number", Function(a) If(a.Count = 1, "((" & a(0) & ") + 0)", Nothing))
+            code = RewriteCalls(code, "rawtohex", Function(a) If(a.Count = 1, "(" & a(0) & ")", Nothing))
+            code = RewriteCalls(code, "hextoraw", Function(a) If(a.Count = 1, "(" & a(0) & ")", Nothing))
+            Return RewriteCalls(code, "sys_context", Function(a)
+                                                         Select Case If(a.Count = 2, a(1).Trim.ToUpper, "")
+                                                             Case "'SESSIONID'" : Return CStr(AudSid)
+                                                             Case "'SESSION_USER'", "'CURRENT_USER'" : Return "'" & UserName.Replace("'", "''") & "'"
+                                                             Case Else : Return "NULL"
+                                                         End Select
+                                                     End Function)
         End Function
 #End Region
 
@@ -401,13 +430,6 @@ Namespace System.Data.OracleClient
             Return Regex.Replace(sql, SPLIT, Function(m) If(m.Groups(2).Success Or m.Value.StartsWith(""""), m.Value.Replace("""", ""), " "))
         End Function
 
-        ''' <summary>
-        ''' Oracle's SQL as SQLite takes it: SYSDATE as a call, names holding # quoted.
-        ''' </summary>
-        Public Shared Function Rewrite(ByVal sql As String) As String
-            Return MapCode(sql, Function(code) Regex.Replace(Regex.Replace(code, "(?<![\w$#])SYSDATE(?![\w$#(])", "sysdate()", RegexOptions.IgnoreCase), _
-                                                            "(?<![\w$#])([A-Za-z_][\w$]*#[\w$#]*)", """$1"""))
-        End Function
 
         Private Shared Function Names(ByVal code As String, ByVal name As String) As Boolean
             Return Regex.IsMatch(CodeOnly(code), "(?<![\w$#])" & Regex.Escape(name) & "(?![\w$#])", RegexOptions.IgnoreCase)

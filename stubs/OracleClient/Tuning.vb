@@ -104,7 +104,7 @@ Namespace System.Data.OracleClient
             Dim steps As List(Of PlanStep)
             Dim findings As New List(Of String)
             Try
-                steps = s.Plan(OracleSession.Rewrite(t.Statement))
+                steps = s.Plan(s.Rewrite(t.Statement))
                 For Each st As PlanStep In steps
                     If st.Operation = "TABLE ACCESS" And st.Options = "FULL" Then
                         Dim numRows As Object = s.NewCommand("SELECT num_rows FROM all_tables WHERE table_name = :t", st.ObjectName).ExecuteScalar()
