@@ -182,6 +182,7 @@ Public Class QueryJobTests
         Dim emp As PlanNode = steps.Find(Function(s) s.ObjectName = "EMP")
         Assert.Equal("TABLE ACCESS FULL on SCOTT.EMP", emp.Text)
         Assert.Equal(14, emp.ObjectNumRows)
+        Assert.Matches("^\d{4}-\d\d-\d\d-\d\d:\d\d:\d\d$", emp.ObjectLastAnalyzed)
         Assert.Contains(steps, Function(s) s.ObjectName = "DEPT" And s.AccessPredicates <> "(null)")
         Assert.Equal(epi.ciSteps.Count, steps.Count)
     End Sub
