@@ -431,10 +431,6 @@ Namespace System.Data.OracleClient
         End Function
 
 
-        Private Shared Function Names(ByVal code As String, ByVal name As String) As Boolean
-            Return Regex.IsMatch(CodeOnly(code), "(?<![\w$#])" & Regex.Escape(name) & "(?![\w$#])", RegexOptions.IgnoreCase)
-        End Function
-
         Private Shared Function ParamValue(ByVal p As OracleParameter) As Object
             If p.Value Is Nothing OrElse TypeOf p.Value Is DBNull Then Return DBNull.Value
             If TypeOf p.Value Is OracleDateTime Then Return ToJulian(CType(p.Value, OracleDateTime).Value)
@@ -501,8 +497,9 @@ Namespace System.Data.OracleClient
         ''' Copies the shared state into the TEMP tables that the statement names.
         ''' </summary>
         Private Sub Refresh(ByVal code As String)
+            Dim bare As String = CodeOnly(code)
             For Each t As String In SharedTables.Keys
-                If Not Names(code, t) Then Continue For
+                If Not Regex.IsMatch(bare, "(?<![\w$#])" & Regex.Escape(t) & "(?![\w$#])", RegexOptions.IgnoreCase) Then Continue For
                 Dim rows As New List(Of Object())
                 SyncLock OracleServer.Lock
                     Select Case t
