@@ -642,7 +642,7 @@ Public Class ConnInfo
         sqlText = Me.adaptQueryText(qry, prm, Nothing, curKey)
         sqlText = sqlText.Replace(curKey, "")
 
-        taskName = conn.createTuningTask(qry, Me.ciUsername)
+        taskName = conn.createTuningTask(sqlText, Me.ciUsername)
         conn.InUse = False
         If taskName Is Nothing Then
             Return False

@@ -73,7 +73,7 @@ Public Class MainForm
 
         ' A file given on the command line is opened only when checkH is above 0. The code
         ' elsewhere treats 0 as expired and 1 as trial.
-        Dim myArg As String = Command().Trim()
+        Dim myArg As String = Command().Trim().Trim(""""c)
         If myArg <> "" Then
             Dim daysAvail As Integer = License.checkH(Today)
             If daysAvail > 0 Then
