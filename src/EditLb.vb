@@ -17,6 +17,7 @@ Public Class EditLb
         editForm.tbNewLabel.SelectAll()
 
         editForm.ShowDialog()
+        editForm.Dispose()
 
         Return textInput
 

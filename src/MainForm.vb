@@ -344,8 +344,9 @@ Public Class MainForm
             savePass = False
         End If
 
+        Dim myStr As Stream
         Try
-            Dim myStr As Stream = dlgSave.OpenFile()
+            myStr = dlgSave.OpenFile()
             If myStr Is Nothing Then
                 MessageBox.Show("Could not open file for save.", "Error")
                 Throw New SfaStopException
@@ -355,8 +356,17 @@ Public Class MainForm
             AddRecentFile(dlgSave.FileName)
             GlobItems.FileSaved = True
             GlobItems.WriteLog("Saved analysis to " & dlgSave.FileName)
+        Catch ex As SfaStopException
+            Throw
         Catch ex As Exception
             MessageBox.Show("Error saving file:" + Chr(13) + ex.Message, "Error", MessageBoxButtons.OK)
+            ' The file is released even when what is still buffered for it cannot be written.
+            If myStr IsNot Nothing Then
+                Try
+                    myStr.Close()
+                Catch
+                End Try
+            End If
             Throw New SfaStopException
         End Try
     End Sub

@@ -38,6 +38,7 @@ Public Class PrioTab
         If fixedMsg IsNot Nothing Then
             Dim sz As SizeF = g.MeasureString(fixedMsg, fontV)
             g.DrawString(fixedMsg, fontV, Brushes.Black, Me.Width \ 2 - CInt(sz.Width) \ 2, Me.Height \ 2 - CInt(sz.Height) \ 2)
+            fontV.Dispose()
             Exit Sub
         End If
         Dim fontN As New Font(System.Drawing.FontFamily.GenericSansSerif, 8)
@@ -86,10 +87,12 @@ Public Class PrioTab
         Next
         Dim minSz As Size = Me.AutoScrollMinSize
         ' The scroll area is sized from the cached widths plus the 4 pixel gap, and 16 pixels per
-        ' item plus 2.
+        ' row, the heading included, plus 2.
         minSz.Width = maxWidthN + maxWidthV + 4
-        minSz.Height = 2 + _prioTabItems.Count * 16
+        minSz.Height = 2 + lrow * 16
         Me.AutoScrollMinSize = minSz
+        fontN.Dispose()
+        fontV.Dispose()
     End Sub
 
 

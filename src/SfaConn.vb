@@ -21,7 +21,8 @@ Public Class SfaConn
     Public tuningTaskName As String
     ''' <summary>
     ''' Maps parameter name to the last value issued with ALTER SESSION on this connection. It is
-    ''' created on the first alter, so Nothing means none was altered yet.
+    ''' created on the first alter and dropped by close, so Nothing means none was altered yet in
+    ''' the current session.
     ''' </summary>
     Private IParsAltered As Collections.Hashtable
 
@@ -224,6 +225,9 @@ Public Class SfaConn
 
         'zero the ciSID
         ciSID = -1
+
+        'the parameters altered in the closed session do not hold in the next one
+        IParsAltered = Nothing
 
     End Sub
 

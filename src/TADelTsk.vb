@@ -38,5 +38,6 @@ Public Class TADelTsk
         tadt.tasksCreated = tasks
         tadt.advisorConnInfo = advisor
         tadt.ShowDialog()
+        tadt.Dispose()
     End Sub
 End Class

@@ -82,12 +82,9 @@ Public Class ConnectionTests
     End Sub
 
     ''' <summary>
-    ''' SfaConn.open tells the user why a connection failed; the test's own timer closes that
-    ''' message box and keeps its caption.
+    ''' The test's own timer closes each message box that the program shows and keeps its caption.
     ''' </summary>
-    <Fact>
-    Public Sub AccountOnAnUnknownDatabaseFailsToConnect()
-        Dim captions As New List(Of String)
+    Private Shared Function BoxCloser(ByVal captions As List(Of String)) As Timer
         Dim closer As New Timer With {.Interval = 100}
         AddHandler closer.Tick, Sub()
                                     For Each f As Form In Application.OpenForms
@@ -99,12 +96,46 @@ Public Class ConnectionTests
                                     Next
                                 End Sub
         closer.Start()
+        Return closer
+    End Function
+
+    ''' <summary>
+    ''' SfaConn.open tells the user why a connection failed.
+    ''' </summary>
+    <Fact>
+    Public Sub AccountOnAnUnknownDatabaseFailsToConnect()
+        Dim captions As New List(Of String)
+        Dim closer As Timer = BoxCloser(captions)
         Dim ci As ConnInfo = db.Account("SCOTT", "NOSUCHDB")
         Assert.False(ci.openConnection())
         closer.Stop()
         Assert.Equal({"Connection Error"}, captions.ToArray)
         Assert.False(ci.IsConnected)
         Assert.DoesNotContain("Successfully connected", db.Log.Text)
+    End Sub
+
+    ''' <summary>
+    ''' testConnection finds the session lost, says so and opens a new one, in which a parameter
+    ''' altered in the old session is issued again.
+    ''' </summary>
+    <Fact>
+    Public Sub LostSessionIsReopenedAndItsParametersAreIssuedAgain()
+        Dim ci As ConnInfo = db.Account("SCOTT", "ORCL")
+        Dim conn As New SfaConn
+        Assert.True(conn.open(ci))
+        Dim ip As New IPar With {.IParName = "optimizer_mode", .IParValue = "FIRST_ROWS"}
+        conn.alterSessionIPar(ip)
+        conn.ciOracleConnection.Close()
+        Dim captions As New List(Of String)
+        Dim closer As Timer = BoxCloser(captions)
+        conn.testConnection()
+        closer.Stop()
+        Assert.Equal({"Error"}, captions.ToArray)
+        conn.alterSessionIPar(ip)
+        Dim issued As String = "Issued ALTER SESSION SET ""optimizer_mode"" = FIRST_ROWS;"
+        Assert.Equal(2, db.Log.Lines.Count(Function(l) l.EndsWith(issued)))
+        Assert.Equal("1", conn.executeScalarQuery("select count(*) from dual"))
+        conn.close()
     End Sub
 End Class
 
@@ -220,6 +251,13 @@ Public Class QueryJobTests
         Assert.Equal(4, ei.RunningStatus)
         Assert.Equal(5, Stat(ei, ExecInfo.ROWS_FETCHED))
         Assert.Contains("Execution interrupted for Query #1/Parametrization #1.", db.Log.Text)
+
+        ' Shown under its heading, as the main window shows a partial execution, the last row of the
+        ' statistics can be scrolled into view.
+        Dim stats As New PrioTab With {.Size = New Drawing.Size(300, 40)}
+        stats.SetItems(ei.GetStatData, "* * * Partial Execution * * *")
+        stats.DrawToBitmap(New Drawing.Bitmap(300, 40), New Drawing.Rectangle(0, 0, 300, 40))
+        Assert.True(stats.AutoScrollMinSize.Height >= (ei.GetStatData.Count + 1) * 16)
     End Sub
 
     <Fact>
@@ -243,7 +281,7 @@ Public Class QueryJobTests
     Public Sub TuningTaskReportsTheFullScanAndIsDropped()
         Dim adv As ConnInfo = Nothing
         Dim taskName As String = Nothing
-        Assert.True(ci.createTuningTask("select * from orders where amount > 9000", adv, taskName))
+        Assert.True(ci.createTuningTask("select * from orders where amount > ?", adv, taskName))
         Assert.Same(ci, adv)
         Assert.True(adv.startTuningTask(taskName))
         Dim status As String = Nothing, started As String = Nothing, elapsed As String = Nothing
@@ -254,6 +292,7 @@ Public Class QueryJobTests
         Assert.Matches("^\d\d:\d\d:\d\d$", elapsed)
         Dim report As String = adv.getTuningTaskReport(taskName)
         Assert.Contains("50000 rows (analysed) of table SCOTT.ORDERS by a full table scan", report)
+        Assert.Contains("where amount > :x1", report)
 
         adv.dropTuningTask(taskName)
         status = "GONE"
