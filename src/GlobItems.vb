@@ -82,8 +82,8 @@ Friend Module RegFnc
         frmPos.Y = CInt(cKey.GetValue(frmLabel & "PosY", 0))
         ' With nothing saved, the position is (0,0) and both sizes are -1, which no real size can
         ' be.
-        frmSize.Width = CInt(cKey.GetValue(frmLabel & "SizX", -1))
-        frmSize.Height = CInt(cKey.GetValue(frmLabel & "SizY", -1))
+        frmSize.Width = CInt(cKey.GetValue(frmLabel & "SizX", REGISTRY_INTEGER_NULL))
+        frmSize.Height = CInt(cKey.GetValue(frmLabel & "SizY", REGISTRY_INTEGER_NULL))
         cKey.Close()
     End Sub
 

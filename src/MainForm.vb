@@ -51,7 +51,7 @@ Public Class MainForm
         Dim formSize As Size
         RegFnc.getFormPos("Main", pos, formSize)
         ' A stored height of -1 means no saved position, so the designer layout is kept.
-        If formSize.Height <> -1 Then
+        If formSize.Height <> RegFnc.REGISTRY_INTEGER_NULL Then
             Me.Location = pos
             Me.Size = formSize
         End If
@@ -496,7 +496,7 @@ Public Class MainForm
 
         QueryInfo.ListOfQueries = New ArrayList()
         displayExecPlan(Nothing, False)
-        displayExecStats(Nothing, 2)
+        displayExecStats(Nothing, RG_LAST)
         tvBrowser.Nodes.Clear()
         tbQuery.Text = ""
 
@@ -663,7 +663,7 @@ Public Class MainForm
         ' Stats are refreshed only when this execution is the one on screen. Passing 3 keeps its
         ' "Selected"/"Last" title.
         If ei Is displayedEi Then
-            displayExecStats(ei, 3)
+            displayExecStats(ei, RG_NAO_SEI)
         End If
 
         If rStatus = 2 Then
@@ -1021,8 +1021,8 @@ Public Class MainForm
             displayedEi = Nothing
         Else
             Dim runType As String
-            If selected <> 3 Then
-                If selected = 1 Then
+            If selected <> RG_NAO_SEI Then
+                If selected = RG_SELECTED Then
                     runType = "Selected"
                 Else
                     runType = "Last"
@@ -1089,7 +1089,7 @@ Public Class MainForm
                 myEpi = Nothing
             End If
 
-            displayExecStats(myEi, 2)
+            displayExecStats(myEi, RG_LAST)
             displayExecPlan(myEpi, False)
 
             currentParam = Nothing
@@ -1110,7 +1110,7 @@ Public Class MainForm
             currentParam = myP
             myEpi = myP.ciLastPlan
 
-            displayExecStats(myEi, 1)
+            displayExecStats(myEi, RG_SELECTED)
             displayExecPlan(myEpi, False)
 
         ElseIf TypeOf (nd) Is ExecPlanInfo Then
@@ -1130,7 +1130,7 @@ Public Class MainForm
 
             ' Here the plan is the selected item and the stats come from the set's last execution.
             displayExecPlan(myEpi, True)
-            displayExecStats(myEi, 2)
+            displayExecStats(myEi, RG_LAST)
 
         ElseIf TypeOf (nd) Is ParamSet Then
             Dim myP As ParamSet = DirectCast(nd, ParamSet)
@@ -1151,7 +1151,7 @@ Public Class MainForm
             currentParam = myP
 
             displayExecPlan(myEpi, False)
-            displayExecStats(myEi, 2)
+            displayExecStats(myEi, RG_LAST)
         End If
     End Sub
 
@@ -1345,7 +1345,7 @@ Public Class MainForm
                     currentQuery = Nothing
                     tbQuery.Text = ""
                     ' if has no queries, initializes statistics
-                    displayExecStats(Nothing, 2)
+                    displayExecStats(Nothing, RG_LAST)
                     displayExecPlan(Nothing, False)
                 End If
                 currentParam = Nothing

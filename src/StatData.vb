@@ -13,7 +13,7 @@ Public Class StatData
             ' applies to number 29031973.
             If sdName = "recursive cpu usage" Or sdName.ToLower = "cpu used by this session" Or sdNumber = 29031973 Then
                 Return GTextMicros(sdValue * 10000)
-            ElseIf sdName = "client time" Then
+            ElseIf sdName = ExecInfo.CLIENT_TIME Then
                 Return GTextMicros(sdValue)
             Else
                 Return CStr(sdValue)
