@@ -179,20 +179,20 @@ Public Class ConnInfo
             cinf = CType(currentDictEntry.Value, ConnInfo)
             If cinf.ciDatabase = Me.ciDatabase Then
                 If cinf.CheckedViews IsNot Nothing Then
-                    Dim contig As Boolean = True
+                    Dim allMand As Boolean = True
                     Dim countOpt As Integer = 0
                     Dim s1, s2 As String
                     For Each s1 In mand
-                        contig = contig And CBool(cinf.CheckedViews(s1))
+                        allMand = allMand And CBool(cinf.CheckedViews(s1))
                     Next
-                    If contig And opt IsNot Nothing Then
+                    If allMand And opt IsNot Nothing Then
                         For Each s2 In opt
                             If CBool(cinf.CheckedViews(s2)) Then
                                 countOpt += 1
                             End If
                         Next
                     End If
-                    If contig And countOpt > mostOpt Then
+                    If allMand And countOpt > mostOpt Then
                         mostOptCInf = cinf
                         mostOpt = countOpt
                     End If
@@ -369,7 +369,7 @@ Public Class ConnInfo
     End Function
 
     Function executeReadAll(ByRef qry As QueryInfo, ByRef prm As ParamSet) As ExecInfo
-        Dim infamous As SfaConn
+        Dim execSfaConn As SfaConn
         Dim V_SessionC As SfaConn
         Dim V_StatC As SfaConn
         Dim sqlText As String
@@ -385,30 +385,30 @@ Public Class ConnInfo
             V_StatC.InUse = True
             V_SessionC.InUse = True
 
-            infamous = Me.getFreeSfaConn(True, prm.GetIParData)
-            infamous.InUse = True
-            infamous.testConnection()
+            execSfaConn = Me.getFreeSfaConn(True, prm.GetIParData)
+            execSfaConn.InUse = True
+            execSfaConn.testConnection()
 
             Dim s As DictionaryEntry
             For Each s In prm.GetIParData
-                infamous.alterSessionIPar(CType(s.Value, IPar))
+                execSfaConn.alterSessionIPar(CType(s.Value, IPar))
             Next
 
         Catch ex As SfaStopException
             If V_StatC IsNot Nothing Then V_StatC.InUse = False
             If V_SessionC IsNot Nothing Then V_SessionC.InUse = False
-            If infamous IsNot Nothing Then infamous.InUse = False
+            If execSfaConn IsNot Nothing Then execSfaConn.InUse = False
             Return Nothing
 
         End Try
 
-        forceSIDIn(infamous, V_SessionC)
+        forceSIDIn(execSfaConn, V_SessionC)
 
-        If infamous.ciSID = -1 Then
+        If execSfaConn.ciSID = -1 Then
             WriteLog("Could not retrieve SID value for session of " & Me.ToString & ".")
             If V_StatC IsNot Nothing Then V_StatC.InUse = False
             If V_SessionC IsNot Nothing Then V_SessionC.InUse = False
-            If infamous IsNot Nothing Then infamous.InUse = False
+            If execSfaConn IsNot Nothing Then execSfaConn.InUse = False
             Return Nothing
         End If
 
@@ -423,7 +423,7 @@ Public Class ConnInfo
         Try
             ' Baseline statistics taken before the run, keyed by lowercase name, for the task to
             ' compare against.
-            prevStatList = V_StatC.queryExecStats(infamous.ciSID)
+            prevStatList = V_StatC.queryExecStats(execSfaConn.ciSID)
             prevStatHash = New Hashtable
             For Each sd In prevStatList
                 prevStatHash.Add(sd.sdName.ToLower, sd)
@@ -433,13 +433,13 @@ Public Class ConnInfo
             MessageBox.Show("Error when getting session statistics:" & Chr(13) & ex.Message, "Error")
             If V_StatC IsNot Nothing Then V_StatC.InUse = False
             If V_SessionC IsNot Nothing Then V_SessionC.InUse = False
-            If infamous IsNot Nothing Then infamous.InUse = False
+            If execSfaConn IsNot Nothing Then execSfaConn.InUse = False
             Return Nothing
 
         End Try
 
         ' Passing the execution session makes adaptQueryText register each bind value on it.
-        sqlText = Me.adaptQueryText(qry.ciQueryText, prm, infamous, Nothing)
+        sqlText = Me.adaptQueryText(qry.ciQueryText, prm, execSfaConn, Nothing)
 
         Dim ei As New ExecInfo
 
@@ -450,7 +450,7 @@ Public Class ConnInfo
         ei.ciConnectionName = Me.ToString
 
         Dim task As New ExecTask
-        task.execSfaConn = infamous
+        task.execSfaConn = execSfaConn
         task.statsSfaConn = V_StatC
         task.adaptedQueryText = sqlText
         task.prevStatsHash = prevStatHash
@@ -488,24 +488,24 @@ Public Class ConnInfo
     End Sub
 
     Function capturePlan(ByRef qry As QueryInfo, ByRef prm As ParamSet) As ExecPlanInfo
-        Dim infamous As SfaConn
-        Dim V_SessionC As SfaConn
+        Dim execSfaConn As SfaConn
+        Dim V_SqlC As SfaConn
         Dim curKey As String
         Try
-            V_SessionC = Me.getSfaConnByCheckedViews(True, New String() {"V$SQL", "V$SQL_PLAN"}, New String() {"V$SQL_PLAN_STATISTICS_ALL", "DBA_INDEXES", "DBA_TABLES"})
-            V_SessionC.InUse = True
-            V_SessionC.testConnection()
-            infamous = Me.getFreeSfaConn(True, prm.GetIParData)
-            infamous.InUse = True
-            infamous.testConnection()
+            V_SqlC = Me.getSfaConnByCheckedViews(True, New String() {"V$SQL", "V$SQL_PLAN"}, New String() {"V$SQL_PLAN_STATISTICS_ALL", "DBA_INDEXES", "DBA_TABLES"})
+            V_SqlC.InUse = True
+            V_SqlC.testConnection()
+            execSfaConn = Me.getFreeSfaConn(True, prm.GetIParData)
+            execSfaConn.InUse = True
+            execSfaConn.testConnection()
             Dim s As DictionaryEntry
             For Each s In prm.GetIParData
-                infamous.alterSessionIPar(CType(s.Value, IPar))
+                execSfaConn.alterSessionIPar(CType(s.Value, IPar))
             Next
 
         Catch ex As SfaStopException
-            If V_SessionC IsNot Nothing Then V_SessionC.InUse = False
-            If infamous IsNot Nothing Then infamous.InUse = False
+            If V_SqlC IsNot Nothing Then V_SqlC.InUse = False
+            If execSfaConn IsNot Nothing Then execSfaConn.InUse = False
             Return Nothing
 
         End Try
@@ -516,35 +516,35 @@ Public Class ConnInfo
         Try
 
             ' Looks for an already parsed cursor first, and reparses only when none is found.
-            V_SessionC.queryCursorAddress(curKey, sCurs)
+            V_SqlC.queryCursorAddress(curKey, sCurs)
 
             If sCurs.Count = 0 Then
                 WriteLog("Cursor not found. Reparsing...")
-                If Not infamous.parseQuery(sqlText) Then
+                If Not execSfaConn.parseQuery(sqlText) Then
                     ' Leaves the plan empty; epi is still returned, without its fields set.
                     Exit Try
                 End If
-                V_SessionC.queryCursorAddress(curKey, sCurs)
+                V_SqlC.queryCursorAddress(curKey, sCurs)
             End If
 
             Dim sCur As SfaOraCur
 
             ChooseSCur(sCurs, sCur, curKey)
 
-            Dim stepList As Hashtable = V_SessionC.capturePlan(sCur)
+            Dim stepList As Hashtable = V_SqlC.capturePlan(sCur)
 
             If stepList.Count = 0 Then
                 WriteLog("Plan not found for cursor. Reparsing...")
-                If Not infamous.parseQuery(sqlText) Then
+                If Not execSfaConn.parseQuery(sqlText) Then
                     Exit Try
                 End If
 
                 sCurs.Clear()
-                V_SessionC.queryCursorAddress(curKey, sCurs)
+                V_SqlC.queryCursorAddress(curKey, sCurs)
 
                 ChooseSCur(sCurs, sCur, curKey)
 
-                stepList = V_SessionC.capturePlan(sCur)
+                stepList = V_SqlC.capturePlan(sCur)
             End If
 
             epi.ciType = 2
@@ -557,27 +557,27 @@ Public Class ConnInfo
         Catch ex As SfaStopException
 
         End Try
-        infamous.cancelQuery()
-        If V_SessionC IsNot Nothing Then V_SessionC.InUse = False
-        If infamous IsNot Nothing Then infamous.InUse = False
+        execSfaConn.cancelQuery()
+        If V_SqlC IsNot Nothing Then V_SqlC.InUse = False
+        If execSfaConn IsNot Nothing Then execSfaConn.InUse = False
 
         Return epi
     End Function
 
     Function generatePlan(ByRef qry As QueryInfo, ByRef prm As ParamSet) As ExecPlanInfo
-        Dim infamous As SfaConn
+        Dim execSfaConn As SfaConn
 
         Try
-            infamous = Me.getFreeSfaConn(True, prm.GetIParData)
-            infamous.InUse = True
-            infamous.testConnection()
+            execSfaConn = Me.getFreeSfaConn(True, prm.GetIParData)
+            execSfaConn.InUse = True
+            execSfaConn.testConnection()
 
             ' The plan table must exist before generatePlan explains the statement.
-            infamous.createPlanTable()
+            execSfaConn.createPlanTable()
 
             Dim s As DictionaryEntry
             For Each s In prm.GetIParData
-                infamous.alterSessionIPar(CType(s.Value, IPar))
+                execSfaConn.alterSessionIPar(CType(s.Value, IPar))
             Next
 
             Dim epi As New ExecPlanInfo
@@ -586,7 +586,7 @@ Public Class ConnInfo
             epi.ciType = 1
 
             epi.ciConnectionName = Me.ToString
-            epi.ciSteps = infamous.generatePlan(sqlText)
+            epi.ciSteps = execSfaConn.generatePlan(sqlText)
 
             epi.arvorize()
 
@@ -594,12 +594,12 @@ Public Class ConnInfo
             epi.ciLabel = "Generated Plan"
             epi.Text = epi.DefaultLabel
 
-            If infamous IsNot Nothing Then infamous.InUse = False
+            If execSfaConn IsNot Nothing Then execSfaConn.InUse = False
 
             Return epi
 
         Catch ex As SfaStopException
-            If infamous IsNot Nothing Then infamous.InUse = False
+            If execSfaConn IsNot Nothing Then execSfaConn.InUse = False
             Return Nothing
 
         End Try
@@ -664,8 +664,8 @@ Public Class ConnInfo
         conn.tuningTaskName = taskName
         ' Runs the task on its own thread. The session stays marked in use and is not released
         ' here.
-        Dim trimThread As New Thread(AddressOf conn.runTuningTask)
-        trimThread.Start()
+        Dim tuningThread As New Thread(AddressOf conn.runTuningTask)
+        tuningThread.Start()
         Return True
     End Function
 

@@ -331,12 +331,12 @@ Module LoadSave
         ' External entities and DTD references in the file are not fetched.
         doc.XmlResolver = Nothing
         doc.Load(ss)
-        Dim anal As XmlNode = doc.Item("ANALYSIS")
+        Dim analysis As XmlNode = doc.Item("ANALYSIS")
         'read the header, get the nextLabel so we know how to increment.
-        GlobItems.nextLabel = CInt(anal.Attributes("NEXTLABEL").Value)
+        GlobItems.nextLabel = CInt(analysis.Attributes("NEXTLABEL").Value)
         ' A file with no SFAVER counts as "1.0". Versions compare as text, for example "0.9" <
         ' "1.0" < "1.1".
-        Dim fileSFAVer As String = GetAttrValue(anal, "SFAVER", "1.0")
+        Dim fileSFAVer As String = GetAttrValue(analysis, "SFAVER", "1.0")
         If fileSFAVer < "1.0" Then
             GlobItems.WriteLog("Converting older version (" & fileSFAVer & ") analysis file to version " & "1.0" & ".")
         ElseIf fileSFAVer > "1.0" Then
@@ -345,7 +345,7 @@ Module LoadSave
         End If
         'read the connections
         ConnInfo.ListOfConnInfo.Clear()
-        For Each connNode As XmlNode In CType(anal.Item("CONNECTIONS"), XmlNode).ChildNodes
+        For Each connNode As XmlNode In CType(analysis.Item("CONNECTIONS"), XmlNode).ChildNodes
             Dim ci As New ConnInfo
             ci.ciUsername = connNode.Attributes("USERNAME").Value
             ci.ciPassword = connNode.Attributes("PASSWORD").Value
@@ -359,7 +359,7 @@ Module LoadSave
         Next
         'read the queries
         QueryInfo.ListOfQueries = New ArrayList()
-        For Each sqlNode As XmlNode In CType(anal.Item("QUERIES"), XmlNode).ChildNodes
+        For Each sqlNode As XmlNode In CType(analysis.Item("QUERIES"), XmlNode).ChildNodes
             Dim qr As New QueryInfo
             qr.ImageIndex = 0
             qr.SelectedImageIndex = 1

@@ -34,7 +34,7 @@ Public Class MainForm
     ''' </summary>
     Private Const RG_SELECTED As Integer = 1
     Private Const RG_LAST As Integer = 2
-    Private Const RG_NAO_SEI As Integer = 3
+    Private Const RG_UNCHANGED As Integer = 3
 
     Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Set first so other code can reach this form during the rest of the load.
@@ -660,10 +660,10 @@ Public Class MainForm
         ei.RunningStatus = rStatus
         ei.Text = ei.DefaultLabel
 
-        ' Stats are refreshed only when this execution is the one on screen. Passing 3 keeps its
+        ' Stats are refreshed only when this execution is the one on screen. RG_UNCHANGED keeps its
         ' "Selected"/"Last" title.
         If ei Is displayedEi Then
-            displayExecStats(ei, RG_NAO_SEI)
+            displayExecStats(ei, RG_UNCHANGED)
         End If
 
         If rStatus = 2 Then
@@ -1021,7 +1021,7 @@ Public Class MainForm
             displayedEi = Nothing
         Else
             Dim runType As String
-            If selected <> RG_NAO_SEI Then
+            If selected <> RG_UNCHANGED Then
                 If selected = RG_SELECTED Then
                     runType = "Selected"
                 Else

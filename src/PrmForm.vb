@@ -194,23 +194,23 @@ Public Class PrmForm
     Private Sub LayoutIParsColumns()
         'sets width of iPars listview columns 
         'should be called after lvIPars.Width change
-        Dim wvl As Integer
         Dim wnm As Integer
+        Dim wvl As Integer
         Dim wvb As Integer
 
         wvb = lvIPars.Width
         ' The name column takes 60% of the list width and the value column takes the rest minus 4.
         ' For a width of 488 that gives 292 and 192, with floors of 200 and 100.
-        wvl = (wvb * 6) \ 10
-        wnm = wvb - wvl - 4
-        If wvl < 200 Then
-            wvl = 200
+        wnm = (wvb * 6) \ 10
+        wvl = wvb - wnm - 4
+        If wnm < 200 Then
+            wnm = 200
         End If
-        If wnm < 100 Then
-            wnm = 100
+        If wvl < 100 Then
+            wvl = 100
         End If
-        chdName.Width = wvl
-        chdValue.Width = wnm
+        chdName.Width = wnm
+        chdValue.Width = wvl
     End Sub
     Private Sub SetBtAdd(ByVal bAdd As Boolean)
         If bAdd Then

@@ -780,7 +780,7 @@ Public Class SfaConn
             Dim dr As OracleClient.OracleDataReader
 
             'node to be completed
-            Dim maskedNode As PlanNode
+            Dim objectNode As PlanNode
 
             'create container arrayList
             oraPlan = New Collections.Hashtable()
@@ -899,11 +899,11 @@ Public Class SfaConn
 
                 'get current node
                 node_id = CGetInt32(dr, 0)
-                maskedNode = oraPlan.Item(node_id)
+                objectNode = oraPlan.Item(node_id)
 
                 'complete PlanNode with new information
-                maskedNode.ObjectNumRows = CGetInt64(dr, 1)
-                maskedNode.ObjectLastAnalyzed = CGetString(dr, 2)
+                objectNode.ObjectNumRows = CGetInt64(dr, 1)
+                objectNode.ObjectLastAnalyzed = CGetString(dr, 2)
 
             End While
 
@@ -932,11 +932,11 @@ Public Class SfaConn
 
                 'get current node
                 node_id = CGetInt32(dr, 0)
-                maskedNode = oraPlan.Item(node_id)
+                objectNode = oraPlan.Item(node_id)
 
                 'complete PlanNode with new information
-                maskedNode.ObjectNumRows = CGetInt64(dr, 1)
-                maskedNode.ObjectLastAnalyzed = CGetString(dr, 2)
+                objectNode.ObjectNumRows = CGetInt64(dr, 1)
+                objectNode.ObjectLastAnalyzed = CGetString(dr, 2)
 
             End While
 

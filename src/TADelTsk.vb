@@ -20,11 +20,11 @@ Public Class TADelTsk
 
     Private Sub btDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btDelete.Click
         Me.Cursor = Cursors.WaitCursor
-        Dim tutname As String
+        Dim taskName As String
         ' Each element is converted to String, so the list must hold only task names. An exception
         ' from a drop ends the loop, leaving later tasks and the wait cursor.
-        For Each tutname In tasksCreated
-            Me.advisorConnInfo.dropTuningTask(tutname)
+        For Each taskName In tasksCreated
+            Me.advisorConnInfo.dropTuningTask(taskName)
         Next
         Me.Cursor = Cursors.Arrow
         Me.Close()
