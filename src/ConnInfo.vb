@@ -122,8 +122,7 @@ Public Class ConnInfo
 
     Shared Function findByData(ByVal user As String, ByVal database As String) As ConnInfo
         ' Hashtable returns Nothing for a missing key, so an unknown account gives Nothing.
-        Dim cinfo As ConnInfo = CType(ConnInfo.ListOfConnInfo.Item(user & "@" & database), ConnInfo)
-        Return cinfo
+        Return CType(ConnInfo.ListOfConnInfo.Item(user & "@" & database), ConnInfo)
     End Function
 
     Shared Function getActive() As ConnInfo
@@ -252,9 +251,8 @@ Public Class ConnInfo
     End Sub
 
     Private Function testView(ByVal vname As String, ByVal useThis As SfaConn) As Boolean
-        Dim TestedSfaConn As SfaConn = useThis
         ' "where 1=2" returns no rows, so this only tests that the view parses and is readable.
-        Dim TestedOk As Boolean = TestedSfaConn.testQuery("select 1 from " & vname & " where 1=2")
+        Dim TestedOk As Boolean = useThis.testQuery("select 1 from " & vname & " where 1=2")
         ' Add throws on a duplicate key, so each view may be tested only once per fresh
         ' CheckedViews.
         CheckedViews.Add(vname, TestedOk)
@@ -262,8 +260,7 @@ Public Class ConnInfo
     End Function
 
     Private Function testAdvisor(ByVal useThis As SfaConn) As Boolean
-        Dim TestedSfaConn As SfaConn = useThis
-        Dim TestedResult As String = TestedSfaConn.executeScalarQuery("select decode(count(*),0,'N','Y') from session_privs where privilege = 'ADVISOR'")
+        Dim TestedResult As String = useThis.executeScalarQuery("select decode(count(*),0,'N','Y') from session_privs where privilege = 'ADVISOR'")
         ' If the query fails, no ADVISOR key is stored, and checkAView reads it as False.
         If TestedResult Is Nothing Then
             Return False
@@ -277,8 +274,7 @@ Public Class ConnInfo
         ' -1 marks an unknown SID. It is resolved through the AUDSID, using a session that can
         ' read V$SESSION.
         If sidConn.ciSID = -1 Then
-            Dim a As Integer = sidConn.getAUDSID
-            sidConn.ciSID = vsessionConn.querySidByAudSid(a)
+            sidConn.ciSID = vsessionConn.querySidByAudSid(sidConn.getAUDSID)
         End If
     End Sub
 

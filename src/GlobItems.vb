@@ -207,7 +207,7 @@ Public Class ProOraType
         If theOraType = OracleType.DateTime Then
             Return "DATE"
         Else
-            Return CType(theOraType, OracleType).ToString.ToUpper
+            Return theOraType.ToString.ToUpper
         End If
     End Function
 

@@ -229,7 +229,7 @@ Module LoadSave
     Private Sub LoadEvents(ByVal px As XmlNode, ByVal ps As ParamSet, ByVal qr As QueryInfo)
         ' A missing EVENTS element throws here. Every PRM written by AnalysisSave has one, even if
         ' it is empty.
-        For Each domEv As XmlNode In CType(px.Item("EVENTS"), XmlNode).ChildNodes()
+        For Each domEv As XmlNode In px.Item("EVENTS").ChildNodes()
             If domEv.Name = "EXECUTION" Then
                 Dim ev As New ExecInfo
                 ev.ciLabel = domEv.Attributes("LABEL").Value
@@ -345,7 +345,7 @@ Module LoadSave
         End If
         'read the connections
         ConnInfo.ListOfConnInfo.Clear()
-        For Each connNode As XmlNode In CType(analysis.Item("CONNECTIONS"), XmlNode).ChildNodes
+        For Each connNode As XmlNode In analysis.Item("CONNECTIONS").ChildNodes
             Dim ci As New ConnInfo
             ci.ciUsername = connNode.Attributes("USERNAME").Value
             ci.ciPassword = connNode.Attributes("PASSWORD").Value
@@ -359,7 +359,7 @@ Module LoadSave
         Next
         'read the queries
         QueryInfo.ListOfQueries = New ArrayList()
-        For Each sqlNode As XmlNode In CType(analysis.Item("QUERIES"), XmlNode).ChildNodes
+        For Each sqlNode As XmlNode In analysis.Item("QUERIES").ChildNodes
             Dim qr As New QueryInfo
             qr.ImageIndex = 0
             qr.SelectedImageIndex = 1
@@ -368,7 +368,7 @@ Module LoadSave
             qr.Text = qr.DefaultLabel
             qr.ciQueryText = sqlNode.Item("QUERYTEXT").InnerText
             QueryInfo.ListOfQueries.Add(qr)
-            For Each paramSubTree As XmlNode In CType(sqlNode.Item("PRMS"), XmlNode).ChildNodes
+            For Each paramSubTree As XmlNode In sqlNode.Item("PRMS").ChildNodes
                 ' Only PRM children are read; other nodes under PRMS are ignored.
                 If paramSubTree.Name = "PRM" Then
                     Dim prSet As New ParamSet
@@ -378,13 +378,13 @@ Module LoadSave
                     prSet.ciTimeout = CInt(GetAttrValue(paramSubTree, "TIMEOUT", "1800"))
                     prSet.Text = prSet.DefaultLabel
                     'load bvs
-                    For Each domBvi As XmlNode In CType(paramSubTree.Item("BVS"), XmlNode).ChildNodes
+                    For Each domBvi As XmlNode In paramSubTree.Item("BVS").ChildNodes
                         Dim bvi As New BindVar(domBvi.Attributes("NAME").Value, CInt(domBvi.Attributes("ORDER").Value), CInt(domBvi.Attributes("POSITION").Value))
                         bvi.biType = ProOraType.FromString(domBvi.Attributes("TYPE").Value)
                         bvi.biValue = domBvi.Attributes("VALUE").Value
                         prSet.AddVarData(bvi)
                     Next
-                    For Each domIPar As XmlNode In CType(paramSubTree.Item("IPARS"), XmlNode).ChildNodes
+                    For Each domIPar As XmlNode In paramSubTree.Item("IPARS").ChildNodes
                         Dim ipar As New IPar
                         ipar.IParName = domIPar.Attributes("NAME").Value
                         ipar.IParValue = domIPar.Attributes("VALUE").Value

@@ -119,10 +119,7 @@ Public Class PrioTab
         _prioTabItems = Nothing
         maxWidthN = 0
         maxWidthV = 0
-        Dim m As Size = Me.AutoScrollMinSize
-        m.Width = 0
-        m.Height = 0
-        Me.AutoScrollMinSize = m
+        Me.AutoScrollMinSize = New Size(0, 0)
         Me.Invalidate()
     End Sub
 

@@ -170,7 +170,6 @@ Public Class SfaConn
     Public Function open(ByVal xiConnInfo As ConnInfo) As Boolean
 
         Dim s1 As String
-        Dim s2 As String
 
         'save ciConnInfo in this instance
         ciConnInfo = xiConnInfo
@@ -191,8 +190,7 @@ Public Class SfaConn
             'try to open a connection
             ciOracleConnection.Open()
         Catch e As Exception
-            s2 = e.Message()
-            MessageBox.Show("Failed to connect to " + xiConnInfo.ToString() + ":" + ChrW(13) + s2, "Connection Error")
+            MessageBox.Show("Failed to connect to " + xiConnInfo.ToString() + ":" + ChrW(13) + e.Message(), "Connection Error")
             ' The connection is set back to Nothing, so later calls show "Not connected." rather
             ' than using a failed connection.
             ciOracleConnection.Dispose()
@@ -418,7 +416,6 @@ Public Class SfaConn
 
         Dim drCur As OracleClient.OracleDataReader
         Dim sCur As SfaOraCur
-        Dim lc As Integer = 0
 
         'add query parameter into ciCommand
         addParameter(":j", OracleClient.OracleType.VarChar, curKey + "%")
@@ -441,9 +438,6 @@ Public Class SfaConn
 
             'add sCur to the ArrayList
             sCurs.Add(sCur)
-
-            'count line
-            lc = lc + 1
 
         End While
 
@@ -1041,7 +1035,6 @@ Public Class SfaConn
 
         'holds the value returned from the scalar 
         Dim ok As Boolean
-        Dim os As OracleClient.OracleString
         ok = False
 
         'check if ok to execute
@@ -1056,7 +1049,7 @@ Public Class SfaConn
             Try
 
                 'execute query and return result
-                os = ciCommand.ExecuteOracleScalar()
+                ciCommand.ExecuteOracleScalar()
                 ' Success means only that the statement ran. An empty result still returns True,
                 ' and the value read is ignored.
                 ok = True

@@ -105,8 +105,7 @@ Public Class TAForm
     ''' a manual stop.
     ''' </summary>
     Private Sub GetReport()
-        Dim rep As String = advisorConnInfo.getTuningTaskReport(taskName)
-        rtbAdvReport.Text = rep
+        rtbAdvReport.Text = advisorConnInfo.getTuningTaskReport(taskName)
         taskRunning = False
         tmrTimer.Stop()
         cbQueries.Enabled = True
