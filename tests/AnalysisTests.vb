@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Jobs that need no database: saving and reopening an analysis, the trial and licence check, and
+''' What needs no database: saving and reopening an analysis, the trial and licence check, and
 ''' reading the bind variables of a text into a parametrization.
 ''' </summary>
 Public Class AnalysisTests

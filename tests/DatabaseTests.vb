@@ -143,7 +143,7 @@ End Class
 ''' Plans, executions and tuning tasks on ORCL, through ConnInfo and ExecTask as the program joins
 ''' them; an execution reports to a main window that is never shown.
 ''' </summary>
-Public Class QueryJobTests
+Public Class QueryTests
     Implements IClassFixture(Of OrclFixture)
 
     Private ReadOnly db As OrclFixture
